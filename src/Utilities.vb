@@ -104,13 +104,13 @@ Public Module Utilities
         ''' PICTDESC class instance using its sequential layout.
         ''' </summary>
         <DllImport("OleAut32.dll", EntryPoint:="OleCreatePictureIndirect", ExactSpelling:=True, PreserveSig:=False)> _
-        Private Shared Function OleCreatePictureIndirect(<MarshalAs(UnmanagedType.AsAny)> ByVal picdesc As Object, ByRef iid As Guid, <MarshalAs(UnmanagedType.Bool)> ByVal fOwn As Boolean) As IPictureDisp
+        Private Shared Function OleCreatePictureIndirect(<MarshalAs(UnmanagedType.AsAny)> ByVal picdesc As Object, ByRef iid As System.Guid, <MarshalAs(UnmanagedType.Bool)> ByVal fOwn As Boolean) As IPictureDisp
         End Function
 
         ''' <summary>
         ''' The interface id is passed ByRef because the native function takes a pointer to the IID.
         ''' </summary>
-        Private Shared iPictureDispGuid As Guid = GetType(IPictureDisp).GUID
+        Private Shared iPictureDispGuid As System.Guid = GetType(IPictureDisp).GUID
 
         ''' <summary>
         ''' Create a IPictureDisp object from an Icon.
