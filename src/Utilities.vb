@@ -67,7 +67,9 @@ Public Module Utilities
                     Me.hicon = System.IntPtr.Zero
                     ' GetHicon creates a new unmanaged icon handle. Because fOwn is True, the
                     ' picture object takes ownership of it.
-                    Me.hicon = icon.ToBitmap.GetHicon
+                    Using bmp As System.Drawing.Bitmap = icon.ToBitmap
+                        Me.hicon = bmp.GetHicon
+                    End Using
                 End Sub
 
             End Class

@@ -4,13 +4,13 @@ Imports Forms = System.Windows.Forms.Application
 
 Public Class EngraveTextTests
 
-    Private Shared Function LoadAddIn(ByVal oSketch As Object, Optional ByVal oDoc As Document = Nothing, Optional ByRef oAddIn As ApplicationAddInServer = Nothing) As Application
+    Private Shared Function LoadAddIn(ByVal oSketch As Object, Optional ByVal oDoc As Document = Nothing, Optional ByRef oAddIn As ApplicationAddInServer = Nothing, Optional ByVal bFirstTime As Boolean = True) As Application
         If oDoc Is Nothing Then oDoc = New PartDocument
         oDoc.ActivatedObject = oSketch
         oDoc.PropertySets("Design Tracking Properties")("Part Number").Value = "EN-42"
         Dim oApp As New Application With {.ActiveDocument = oDoc, .ActiveEditObject = oSketch}
         oAddIn = CreateObject("EngraveTextAddIn.StandardAddInServer")
-        oAddIn.Activate(New ApplicationAddInSite With {.Application = oApp}, True)
+        oAddIn.Activate(New ApplicationAddInSite With {.Application = oApp}, bFirstTime)
         Return oApp
     End Function
 
@@ -42,10 +42,12 @@ Public Class EngraveTextTests
     End Function
 
     <Fact>
-    Public Sub FirstLoadPlacesTheButtonOnBothSketchPanelsAndLaterLoadsAddNone()
-        Dim oAddIn As ApplicationAddInServer = Nothing
-        Dim oApp As Application = LoadAddIn(Nothing, Nothing, oAddIn)
-        oAddIn.Activate(New ApplicationAddInSite With {.Application = oApp}, False)
+    Public Sub FirstLoadPlacesTheButtonOnBothSketchPanelsAndLaterLoadsOnlyDefineIt()
+        Dim oApp As Application = LoadAddIn(Nothing, Nothing, Nothing, False)
+        Assert.All(SketchPanels(oApp), Sub(p) Assert.Empty(p.CommandControls))
+        Assert.Equal("A sketch must be active to Create Engrave Text.", MessageShownBy(Sub() oApp.CommandManager.ControlDefinitions("id_cm_EngraveText").Execute()))
+
+        oApp = LoadAddIn(Nothing)
         For Each oPanel In SketchPanels(oApp)
             Dim oButton As ButtonDefinition = Assert.Single(oPanel.CommandControls).ControlDefinition
             Assert.Equal("id_cm_EngraveText", oButton.InternalName)

@@ -26,11 +26,9 @@ Public Class StandardAddInServer
 
         ' Initialize UserInterfaceEvents object
         m_uiEvents = g_inventorApplication.UserInterfaceManager.UserInterfaceEvents
-        ' The button is only added on the first load; later loads rely on Inventor keeping the
-        ' controls, and a ribbon reset is handled in OnResetRibbonInterface.
-        If firstTime Then
-            AddToUserInterface()
-        End If
+        ' The button definition is made on every load, but the controls only on the first; later
+        ' loads rely on Inventor keeping them, and a ribbon reset is handled in OnResetRibbonInterface.
+        AddToUserInterface(firstTime)
 
     End Sub
 
@@ -42,6 +40,9 @@ Public Class StandardAddInServer
 
         ' Release the handle to the Inventor UserInterfaceEvents object
         m_uiEvents = Nothing
+
+        ' Release the button definition and its OnExecute handler
+        oBtnCreateEngravingText = Nothing
 
         ' Release the handle to Inventor.Application object
         g_inventorApplication = Nothing
@@ -76,13 +77,14 @@ Public Class StandardAddInServer
 
 #End Region
 
-    Private Sub AddToUserInterface()
+    Private Sub AddToUserInterface(Optional ByVal addControls As Boolean = True)
 
-        ' Create a new button definition.
+        ' Create a new button definition, once per load: a ribbon reset keeps it.
         Dim oCtlDefs As ControlDefinitions = g_inventorApplication.CommandManager.ControlDefinitions
         ' The same bitmap is used for the small and the large icon. The client id ties the
         ' definition to this add-in.
-        oBtnCreateEngravingText = oCtlDefs.AddButtonDefinition("Engrave Text", "id_cm_EngraveText", CommandTypesEnum.kShapeEditCmdType, g_simpleAddInClientID, "Engrave Text", "Engrave Text", PictureDispConverter.ToIPictureDisp(My.Resources.EngraveText), PictureDispConverter.ToIPictureDisp(My.Resources.EngraveText), ButtonDisplayEnum.kAlwaysDisplayText)
+        If oBtnCreateEngravingText Is Nothing Then oBtnCreateEngravingText = oCtlDefs.AddButtonDefinition("Engrave Text", "id_cm_EngraveText", CommandTypesEnum.kShapeEditCmdType, g_simpleAddInClientID, "Engrave Text", "Engrave Text", PictureDispConverter.ToIPictureDisp(My.Resources.EngraveText), PictureDispConverter.ToIPictureDisp(My.Resources.EngraveText), ButtonDisplayEnum.kAlwaysDisplayText)
+        If Not addControls Then Exit Sub
 
         'Get handle to the ribbons and tabs
         Dim oUserInterfaceManager As UserInterfaceManager

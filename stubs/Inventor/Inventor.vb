@@ -113,9 +113,13 @@ Namespace Inventor
         kAlwaysDisplayText = 1
     End Enum
 
+    ' A session's definitions by internal name; one that is already defined throws.
     Public Class ControlDefinitions
+        Inherits Dictionary(Of String, ButtonDefinition)
+
         Public Function AddButtonDefinition(ByVal DisplayName As String, ByVal InternalName As String, ByVal Classification As CommandTypesEnum, ByVal ClientId As String, ByVal DescriptionText As String, ByVal ToolTipText As String, ByVal StandardIcon As Object, ByVal LargeIcon As Object, ByVal ButtonDisplay As ButtonDisplayEnum) As ButtonDefinition
-            Return New ButtonDefinition With {.DisplayName = DisplayName, .InternalName = InternalName, .ClientId = ClientId, .StandardIcon = StandardIcon}
+            Add(InternalName, New ButtonDefinition With {.DisplayName = DisplayName, .InternalName = InternalName, .ClientId = ClientId, .StandardIcon = StandardIcon})
+            Return Item(InternalName)
         End Function
     End Class
 
