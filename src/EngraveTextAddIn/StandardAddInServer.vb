@@ -128,7 +128,7 @@ Public Class StandardAddInServer
 
         ' The dialog is created before the sketch check; if the check fails it is simply never
         ' shown.
-        Dim oSaveEngraveText As New EngraveTextDialog
+        Dim oEngraveText As New EngraveTextDialog
 
         Dim oDoc As Document = g_inventorApplication.ActiveDocument
 
@@ -144,7 +144,7 @@ Public Class StandardAddInServer
         ' designer default.
         Try
             sTextStr = oDoc.PropertySets("Design Tracking Properties")("Part Number").Value.ToString
-            oSaveEngraveText.txtTextToEngrave.Text = sTextStr
+            oEngraveText.txtTextToEngrave.Text = sTextStr
         Catch ex As System.Exception
 
         End Try
@@ -175,7 +175,7 @@ Public Class StandardAddInServer
 
                 If oActiveSketch IsNot Nothing Then
                     ' This must be set before Show, as with the part branch below.
-                    oSaveEngraveText.oSketch = oActiveSketch
+                    oEngraveText.oSketch = oActiveSketch
                 End If
 
             Catch ex As System.Exception
@@ -200,7 +200,7 @@ Public Class StandardAddInServer
                 End Try
 
                 If oActiveSketch IsNot Nothing Then
-                    oSaveEngraveText.oSketch = oActiveSketch 'Make sure you do this before the dialog is shows so things get set correctly.
+                    oEngraveText.oSketch = oActiveSketch 'Make sure you do this before the dialog is shows so things get set correctly.
                 End If
 
             Catch ex As System.Exception
@@ -213,7 +213,7 @@ Public Class StandardAddInServer
         g_inventorApplication.UserInterfaceManager.UserInteractionDisabled = True
         ' Show is modeless, so this handler returns while the dialog is still open, and user
         ' interaction stays disabled after it returns.
-        oSaveEngraveText.Show()
+        oEngraveText.Show()
 
     End Sub
 End Class
