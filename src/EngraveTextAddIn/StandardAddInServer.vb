@@ -158,9 +158,6 @@ Public Class StandardAddInServer
             oAsmDoc = oDoc
 
             Try
-                Dim oAsmCompDef As Inventor.AssemblyComponentDefinition
-                oAsmCompDef = oAsmDoc.ComponentDefinition
-
                 Dim oActiveSketch As Inventor.PlanarSketch = Nothing
 
                 Try
@@ -187,9 +184,6 @@ Public Class StandardAddInServer
             oPartDoc = oDoc
 
             Try
-                Dim oPartCompDef As Inventor.PartComponentDefinition
-                oPartCompDef = oPartDoc.ComponentDefinition
-
                 Dim oActiveSketch As Inventor.PlanarSketch = Nothing
 
                 Try

@@ -157,8 +157,6 @@ Namespace Inventor
 
     Public Class PartDocument
         Inherits Document
-        Public ComponentDefinition As New PartComponentDefinition
-
         Public Sub New()
             MyBase.New(DocumentTypeEnum.kPartDocumentObject)
         End Sub
@@ -166,17 +164,9 @@ Namespace Inventor
 
     Public Class AssemblyDocument
         Inherits Document
-        Public ComponentDefinition As New AssemblyComponentDefinition
-
         Public Sub New()
             MyBase.New(DocumentTypeEnum.kAssemblyDocumentObject)
         End Sub
-    End Class
-
-    Public Class PartComponentDefinition
-    End Class
-
-    Public Class AssemblyComponentDefinition
     End Class
 
     Public Class Sketch
